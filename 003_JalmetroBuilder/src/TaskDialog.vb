@@ -19,6 +19,9 @@ Public Class TaskDialog
         ShieldCritical
         None
         Custom
+        SecurityWarningBar
+        ShieldError
+        PSPBrowse
     End Enum
     Private Enum MessageBeepType
         ''' <summary>
@@ -91,10 +94,10 @@ Public Class TaskDialog
     Private _Form As New Form
     Private _Instruction As Label
     Private _Message As Label
-    Private _Icon As Drawing.Icon
-    Private _CustomIcon As Drawing.Bitmap
+    Private _Icon As System.Drawing.Icon
+    Private _CustomIcon As System.Drawing.Bitmap
     Private _Footer As LinkLabel
-    Private _FooterIcon As Drawing.Icon
+    Private _FooterIcon As System.Drawing.Icon
     Private _Check As CheckBox
     Private _MoreInfo As TextBox
     Private _MoreInfoButton As MoreInfoButton
@@ -679,30 +682,39 @@ Public Class TaskDialog
                 _Icon = SystemIcons.Question
                 MessageBeep(MessageBeepType.Question)
 
+            Case TaskIcon.SecurityWarningBar
+                _Icon = SystemIcons.Warning
+
+            Case TaskIcon.ShieldError
+                _Icon = SystemIcons.Error
+
+            Case TaskIcon.PSPBrowse
+                _Icon = SystemIcons.Application
+
             Case TaskIcon.Shield
                 Dim hIcon As Integer = ExtractIcon(0, "XPSP2RES.DLL", IDI_SHIELD)
                 Dim hnParam As IntPtr = New IntPtr(hIcon)
-                _Icon = Drawing.Icon.FromHandle(hnParam)
+                _Icon = System.Drawing.Icon.FromHandle(hnParam)
 
             Case TaskIcon.ShieldCheck
                 Dim hIcon As Integer = ExtractIcon(0, "XPSP2RES.DLL", IDI_SHIELDCHECK)
                 Dim hnParam As IntPtr = New IntPtr(hIcon)
-                _Icon = Drawing.Icon.FromHandle(hnParam)
+                _Icon = System.Drawing.Icon.FromHandle(hnParam)
 
             Case TaskIcon.ShieldCritical
                 Dim hIcon As Integer = ExtractIcon(0, "XPSP2RES.DLL", IDI_SHIELDCRITICAL)
                 Dim hnParam As IntPtr = New IntPtr(hIcon)
-                _Icon = Drawing.Icon.FromHandle(hnParam)
+                _Icon = System.Drawing.Icon.FromHandle(hnParam)
 
             Case TaskIcon.ShieldQuestion
                 Dim hIcon As Integer = ExtractIcon(0, "XPSP2RES.DLL", IDI_SHIELDQUESTION)
                 Dim hnParam As IntPtr = New IntPtr(hIcon)
-                _Icon = Drawing.Icon.FromHandle(hnParam)
+                _Icon = System.Drawing.Icon.FromHandle(hnParam)
 
             Case TaskIcon.ShieldWarning
                 Dim hIcon As Integer = ExtractIcon(0, "XPSP2RES.DLL", IDI_SHIELDWARNING)
                 Dim hnParam As IntPtr = New IntPtr(hIcon)
-                _Icon = Drawing.Icon.FromHandle(hnParam)
+                _Icon = System.Drawing.Icon.FromHandle(hnParam)
 
                 ' Custom icon is handled separately
         End Select
@@ -732,31 +744,31 @@ Public Class TaskDialog
                 ' icon.
                 ExtractIconEx("XPSP2RES.DLL", IDI_SHIELD, hIconLarge, hIconSmall, 1)
                 Dim hnParam As IntPtr = New IntPtr(hIconSmall)
-                _FooterIcon = Drawing.Icon.FromHandle(hnParam)
+                _FooterIcon = System.Drawing.Icon.FromHandle(hnParam)
 
             Case TaskIcon.ShieldCheck
                 Dim hIconLarge As Integer, hIconSmall As Integer
                 ExtractIconEx("XPSP2RES.DLL", IDI_SHIELDCHECK, hIconLarge, hIconSmall, 1)
                 Dim hnParam As IntPtr = New IntPtr(hIconSmall)
-                _FooterIcon = Drawing.Icon.FromHandle(hnParam)
+                _FooterIcon = System.Drawing.Icon.FromHandle(hnParam)
 
             Case TaskIcon.ShieldCritical
                 Dim hIconLarge As Integer, hIconSmall As Integer
                 ExtractIconEx("XPSP2RES.DLL", IDI_SHIELDCRITICAL, hIconLarge, hIconSmall, 1)
                 Dim hnParam As IntPtr = New IntPtr(hIconSmall)
-                _FooterIcon = Drawing.Icon.FromHandle(hnParam)
+                _FooterIcon = System.Drawing.Icon.FromHandle(hnParam)
 
             Case TaskIcon.ShieldQuestion
                 Dim hIconLarge As Integer, hIconSmall As Integer
                 ExtractIconEx("XPSP2RES.DLL", IDI_SHIELDQUESTION, hIconLarge, hIconSmall, 1)
                 Dim hnParam As IntPtr = New IntPtr(hIconSmall)
-                _FooterIcon = Drawing.Icon.FromHandle(hnParam)
+                _FooterIcon = System.Drawing.Icon.FromHandle(hnParam)
 
             Case TaskIcon.ShieldWarning
                 Dim hIconLarge As Integer, hIconSmall As Integer
                 ExtractIconEx("XPSP2RES.DLL", IDI_SHIELDWARNING, hIconLarge, hIconSmall, 1)
                 Dim hnParam As IntPtr = New IntPtr(hIconSmall)
-                _FooterIcon = Drawing.Icon.FromHandle(hnParam)
+                _FooterIcon = System.Drawing.Icon.FromHandle(hnParam)
 
                 ' Custom icon is not supported in the footer
         End Select
