@@ -132,7 +132,7 @@ Partial Friend Class AppConfig
             sw.Dispose()
         End If
 
-        _XmlMan = New XmlManager(fi.FullName, XmlManager.XML_TYPE.File)
+        _XmlMan = New XmlManager(fi.FullName, XmlManager.XML_TYPE.XML_FILE)
 
         If _XmlMan.XmlError Then
             ModMain.ErrorMessage(My.Resources.ConfigurationErrorText, My.Resources.LoadingConfigErrorText & vbCrLf & vbCrLf & My.Resources.SoundPackagerWillNowCloseText)

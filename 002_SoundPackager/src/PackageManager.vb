@@ -470,9 +470,11 @@ Public Class PackageManager
         xml.Item("SoundPackage/preview/sound", "", False) = Package.PreviewSound
         xml.Item("SoundPackage/notes", "", False) = Package.Notes
         PackageManager.VerifyPackageXml(xml)
-        xml.Item("SoundPackage/allowcopy", "", False) = Convert.ToInt32(Package.AllowCopy)
+        xml.Item("SoundPackage/allowcopy", "", False) = Package.AllowCopy.ToString()
         If (Not String.IsNullOrEmpty(Package.Password)) Then
             xml.Item("SoundPackage/password", "", False) = Jalmetro.Encryption.TripleDESEncrypt.EncryptString(Package.Password, "<TRIPLEDES_KEY>", "<TRIPLEDES_IV>")
+        Else
+            xml.Item("SoundPackage/password", "", False) = String.Empty
         End If
         'we now have to loop through the package construct it's groups
         For s As Integer = 0 To Package.SoundGroups.Count - 1

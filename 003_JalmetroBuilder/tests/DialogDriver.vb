@@ -11,7 +11,7 @@ Public Module DialogDriver
         Dim timer As New Timer With {.Interval = 50}
         AddHandler timer.Tick,
             Sub()
-                For Each f As Form In Application.OpenForms
+                For Each f As Form In System.Windows.Forms.Application.OpenForms
                     Dim button As Button = FindControl(Of Button)(f, Function(b) b.Visible AndAlso b.Text = ButtonText)
                     If f.Visible AndAlso button IsNot Nothing Then
                         timer.Stop()

@@ -149,6 +149,40 @@ Public Class Main
         Friend pgKnownSubject As IntPtr
     End Structure
 
+    Public Sub New()
+        InitializeComponent()
+
+        ' The left bar's buttons, top to bottom. Activate stays hidden until the start-up
+        ' activation check finds no activation.
+        _NewPackageButton = AddLeftbarButton("New Package", 60, AddressOf PanelButton_Click)
+        _GetMoreButton = AddLeftbarButton("Get More", 104, AddressOf PanelButton_Click)
+        _AdvancedButton = AddLeftbarButton("Advanced", 148, AddressOf PanelButton_Click)
+        _AboutButton = AddLeftbarButton("About", 192, AddressOf PanelButton_Click)
+        _ActivateButton = AddLeftbarButton("Activate", 236, AddressOf _ActivateButton_Click)
+        _ActivateButton.Visible = False
+        _CurrentPanel = _PanelPackages
+
+        _HeaderIcon = My.Resources.package
+        _HeaderTitle = "SoundPackager"
+        _HeaderText = "Apply, edit, copy or remove your SoundPackages, or create a new one."
+        _SpLogoTextImage = My.Resources.sp_logo_text
+        _LockedImage = My.Resources.locked
+        _ProgressText = "Loading SoundPackages..."
+        _ProgressBrush = New SolidBrush(_PanelProgress.ForeColor)
+
+        ' The first idle moment runs the start-up activation check.
+        AddHandler System.Windows.Forms.Application.Idle, AddressOf Application_Idle
+    End Sub
+
+    Private Function AddLeftbarButton(ByVal Text As String, ByVal Top As Integer, ByVal Click As EventHandler) As LeftbarButton
+        Dim Button As New LeftbarButton
+        Button.Text = Text
+        Button.Top = Top
+        AddHandler Button.Click, Click
+        _PanelLeftbar.Controls.Add(Button)
+        Return Button
+    End Function
+
     ''' <summary>
     ''' Config is saved before the form hides, so settings changed during the session persist on
     ''' every close.
@@ -271,7 +305,7 @@ Public Class Main
         ' Progress is Config.Packages.Count as a share of PackageCount. For example, 3 of 12 gives
         ' 25. Division here is floating point, and Convert.ToInt32 rounds the result.
         _ProgressLoading.Invoke(UpdateProgressDel, Convert.ToInt32((Config.Packages.Count / PackageCount) * 100))
-        Application.DoEvents()
+        System.Windows.Forms.Application.DoEvents()
     End Sub
 
     Private Sub UpdateLoadingProgress(ByVal Percent As Integer)
@@ -301,7 +335,7 @@ Public Class Main
                         PanelButton_Click(_NewPackageButton, Nothing)
                     End If
                     ' DoEvents lets pending messages be processed before the package is loaded.
-                    Application.DoEvents()
+                    System.Windows.Forms.Application.DoEvents()
                     Dim LoadedPackage As SoundPackage = PackageManager.LoadPackage(NewPackage)
                     If LoadedPackage IsNot Nothing Then
                         Config.Packages.Add(LoadedPackage)
@@ -1189,7 +1223,7 @@ Public Class Main
                 Else
                     ' This is the silent path taken at startup. The idle handler is removed so the
                     ' check and the Nag dialog are not repeated.
-                    RemoveHandler Application.Idle, AddressOf Application_Idle
+                    RemoveHandler System.Windows.Forms.Application.Idle, AddressOf Application_Idle
                     _ActivateButton.Visible = True
                     Dim Dlg As New Nag
                     Dlg.ShowDialog()
@@ -1264,7 +1298,7 @@ Public Class Main
     Private Sub Application_Idle(ByVal sender As Object, ByVal e As EventArgs)
 
         ' The handler removes itself first, so the silent activation check runs only once.
-        RemoveHandler Application.Idle, AddressOf Application_Idle
+        RemoveHandler System.Windows.Forms.Application.Idle, AddressOf Application_Idle
         PerformActivation(False)
 
         If Config.TrialExpired Then

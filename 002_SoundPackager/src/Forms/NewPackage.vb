@@ -134,7 +134,7 @@ Public Class NewPackage
         End If
 
         ' Encrypt the package data template, save it to SoundPackage.data in the package directory
-        Dim entries As String = TripleDESEncrypt.EncryptString(My.Resources.PackageTemplate, "TRIPLEDES_KEY_PLACEHOLDER", "TRIPLEDES_IV_PLACEHOLDER")
+        Dim entries As String = TripleDESEncrypt.EncryptString(My.Resources.PackageTemplate, "<TRIPLEDES_KEY>", "<TRIPLEDES_IV>")
         ' Create SoundPackage.data, write the package template
         Using enFile As New FileStream(packagePath & "SoundPackage.data", FileMode.Create, FileAccess.Write)
             Using stream As New StreamWriter(enFile)

@@ -1,0 +1,88 @@
+Imports Microsoft.Win32
+
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>
+''' Each test starts the program's parts in a profile of its own (test.sh gives the run its own
+''' HOME and ALLUSERSPROFILE): no settings, packages or backups, the seeded sound scheme of
+''' stubs/RegistrySeed, and a new AppConfig and Application, as Sub Main makes them.
+''' </summary>
+Public MustInherit Class ProgramTest
+    Implements IDisposable
+
+    Protected Shared ReadOnly Home As String = Environment.GetEnvironmentVariable("HOME")
+    Protected Shared ReadOnly AllUsersPackages As String = Environment.GetEnvironmentVariable("ALLUSERSPROFILE") & "/Documents/Jalmetro/SoundPackager/"
+    Protected Shared ReadOnly Media As String = Home & "/Media/"
+    Protected Shared ReadOnly Opened As String = Environment.GetEnvironmentVariable("SOUNDPACKAGER_OPENED")
+    Protected Main As Forms.Main
+
+    Protected Sub New()
+        For Each Folder As String In New String() {Home & "/.config/Jalmetro", Home & "/Jalmetro", Environment.GetEnvironmentVariable("ALLUSERSPROFILE")}
+            If Directory.Exists(Folder) Then Directory.Delete(Folder, True)
+        Next
+        If File.Exists(Opened) Then File.Delete(Opened)
+        Registry.CurrentUser.DeleteSubKeyTree("AppEvents", False)
+        RegistrySeed.RegistrySeed.Seed(Media)
+        Sound_Packager.My.MySettings.Default.Reset()
+        Start()
+    End Sub
+
+    ''' <summary>
+    ''' What Sub Main does before the window opens; after OpenMain, a restart of the program.
+    ''' </summary>
+    Protected Sub Start()
+        If Main IsNot Nothing Then Main.Close()
+        ModMain.Config = New AppConfig()
+        Dim StartApp As New Sound_Packager.Application()
+    End Sub
+
+    ''' <summary>
+    ''' Opens the main window as the program does, answers the Nag that the first idle moment
+    ''' shows, and waits until the list has loaded.
+    ''' </summary>
+    Protected Function OpenMain(Optional ByVal NagButton As String = "&Continue") As Forms.Main
+        Main = New Forms.Main()
+        ModMain.App.MainForm = Main
+        Dim NagAnswered As Boolean
+        Answer(NagButton, Sub(f) NagAnswered = True)
+        Main.Show()
+        ' What the message loop of Application.Run does once the window has shown.
+        System.Windows.Forms.Application.RaiseIdle(EventArgs.Empty)
+        WaitFor(Function() NagAnswered AndAlso Not Main._PanelProgress.Visible)
+        Return Main
+    End Function
+
+    Protected Shared Sub WaitFor(ByVal Condition As Func(Of Boolean))
+        Dim Deadline As Date = Date.Now.AddSeconds(30)
+        Do Until Condition()
+            If Date.Now > Deadline Then Throw New TimeoutException(String.Join(",", System.Windows.Forms.Application.OpenForms.Cast(Of Form)().Select(Function(f) f.GetType().Name & ":" & f.Visible & ":" & f.Text)))
+            System.Windows.Forms.Application.DoEvents()
+            Threading.Thread.Sleep(10)
+        Loop
+    End Sub
+
+    Protected Sub ClickLeftbar(ByVal Text As String)
+        Click(FindControl(Of Control)(Main._PanelLeftbar, Function(c) c.Text = Text))
+    End Sub
+
+    Protected Function ListedNames() As List(Of String)
+        Return Main.ListPackages.Items.Cast(Of ListPackagesItem)().Select(Function(i) i.SoundPack.Name).ToList()
+    End Function
+
+    ''' <summary>
+    ''' Makes a package through New Package and the editor, which Edit may fill before OK.
+    ''' </summary>
+    Protected Function CreatePackage(ByVal Name As String, Optional ByVal Edit As Action(Of Forms.Package) = Nothing) As SoundPackage
+        Answer("&Add", Sub(f) CType(f, Forms.NewPackage)._TextName.Text = Name)
+        Answer("&OK", Sub(f) If Edit IsNot Nothing Then Edit(CType(f, Forms.Package)))
+        ClickLeftbar("New Package")
+        Return Config.CurrentSelectedPackage
+    End Function
+
+    Public Overridable Sub Dispose() Implements IDisposable.Dispose
+        For Each f As Form In System.Windows.Forms.Application.OpenForms.Cast(Of Form)().ToList()
+            f.Dispose()
+        Next
+    End Sub
+
+End Class
