@@ -5,8 +5,12 @@
 set -e
 here="$(cd "$(dirname "$0")" && pwd)"
 
-dotnet build -nologo -v q -clp:NoSummary "$here/002_SoundPackager/src/SoundPackager.vbproj"
-dotnet build -nologo -v q -clp:NoSummary "$here/stubs/RegistrySeed/RegistrySeed.vbproj"
+# Builds quietly: the build's output is shown only when it fails.
+build() {
+    log="$(dotnet build -nologo -v q "$1" 2>&1)" || { printf '%s\n' "$log" >&2; exit 1; }
+}
+build "$here/002_SoundPackager/src/SoundPackager.vbproj"
+build "$here/stubs/RegistrySeed/RegistrySeed.vbproj"
 
 export MONO_IOMAP=all
 export ALSA_CONFIG_PATH="$here/stubs/asound.conf"

@@ -147,8 +147,8 @@ Public Class PackageManager
             With groupNodes(t)
 
                 systemGroupName = String.Empty
-                If (.Attributes IsNot Nothing AndAlso .Attributes.Count > 0 AndAlso .Attributes.Item("name") IsNot Nothing) Then
-                    systemGroupName = .Attributes.Item("name").Value
+                If (.Attributes IsNot Nothing AndAlso .Attributes.Count > 0 AndAlso .Attributes("name") IsNot Nothing) Then
+                    systemGroupName = .Attributes("name").Value
                 End If
                 If (systemGroupName Is Nothing OrElse systemGroupName.Equals(String.Empty)) Then
                     systemGroupName = t.ToString
@@ -162,8 +162,8 @@ Public Class PackageManager
                         With groupNode(v)
                             'get the specific sound
                             soundName = String.Empty
-                            If (.Attributes IsNot Nothing AndAlso .Attributes.Count > 0 AndAlso .Attributes.Item("name") IsNot Nothing) Then
-                                soundName = .Attributes.Item("name").Value
+                            If (.Attributes IsNot Nothing AndAlso .Attributes.Count > 0 AndAlso .Attributes("name") IsNot Nothing) Then
+                                soundName = .Attributes("name").Value
                             End If
                             If (soundName Is Nothing) Then
                                 Continue For

@@ -61,6 +61,27 @@ Public MustInherit Class ProgramTest
         Loop
     End Sub
 
+    ''' <summary>Answers the next file dialog with the given file.</summary>
+    Protected Shared Sub AnswerFile(ByVal FileName As String)
+        Answer("Open", Sub(f) FindControl(Of ComboBox)(f, Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = FileName)
+    End Sub
+
+    ''' <summary>Clicks the list item at Index, at a point given from the item's bounds.</summary>
+    Protected Sub ClickItem(ByVal Index As Integer, ByVal At As Func(Of Rectangle, Point))
+        Main.ListPackages.SelectedIndex = Index
+        Dim Location As Point = At(Main.ListPackages.GetItemRectangle(Index))
+        GetType(Control).GetMethod("OnMouseUp", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Main.ListPackages, New Object() {New MouseEventArgs(MouseButtons.Left, 1, Location.X, Location.Y, 0)})
+    End Sub
+
+    ''' <summary>The edit icon of an item, drawn 8 px from its right edge.</summary>
+    Protected Shared Function EditIcon(ByVal Bounds As Rectangle) As Point
+        Return New Point(Bounds.Width - 16, Bounds.Y + 10)
+    End Function
+
+    Protected Function IndexOf(ByVal Name As String) As Integer
+        Return ListedNames().IndexOf(Name)
+    End Function
+
     Protected Sub ClickLeftbar(ByVal Text As String)
         Click(FindControl(Of Control)(Main._PanelLeftbar, Function(c) c.Text = Text))
     End Sub
@@ -75,7 +96,9 @@ Public MustInherit Class ProgramTest
     Protected Function CreatePackage(ByVal Name As String, Optional ByVal Edit As Action(Of Forms.Package) = Nothing) As SoundPackage
         Answer("&Add", Sub(f) CType(f, Forms.NewPackage)._TextName.Text = Name)
         Answer("&OK", Sub(f) If Edit IsNot Nothing Then Edit(CType(f, Forms.Package)))
+        LastError = Nothing
         ClickLeftbar("New Package")
+        If LastError IsNot Nothing Then Throw LastError
         Return Config.CurrentSelectedPackage
     End Function
 

@@ -1,0 +1,71 @@
+Imports Microsoft.Win32
+
+Public Class EditTests
+    Inherits ProgramTest
+
+    ' Mono's registry gives key names in lower case, so events are matched ignoring case.
+
+    ''' <summary>
+    ''' Fills the editor as a user would: details, icon, preview sound, a password, two events
+    ''' from .wav files and one left to the Windows default.
+    ''' </summary>
+    Private Shared Sub FillEditor(ByVal Editor As Forms.Package)
+        Dim Icon As String = Home & "/icon.png"
+        Using Image As New Bitmap(32, 32)
+            Image.Save(Icon, Imaging.ImageFormat.Png)
+        End Using
+        Editor._TextAuthor.Text = "Ann"
+        Editor._TextPassword.Text = "secret"
+        AnswerFile(Icon)
+        Editor._ButtonIcon.PerformClick()
+        AnswerFile(Media & "Asterisk.wav")
+        Editor._ButtonPreviewSound.PerformClick()
+        ChooseSound(Editor, "Close", Media & "Maximize.wav")
+        ChooseSound(Editor, "Open", Media & "Minimize.wav")
+        SelectEvent(Editor, "Navigating")
+        Editor._ButtonSoundDefault.PerformClick()
+    End Sub
+
+    Private Shared Sub SelectEvent(ByVal Editor As Forms.Package, ByVal Name As String)
+        Editor._Tabs.SelectedIndex = 1
+        Editor._TreeSounds.SelectedNode = Editor._TreeSounds.Nodes.Cast(Of TreeNode)().SelectMany(Function(g) g.Nodes.Cast(Of SoundListChildItem)()).First(Function(i) i.Sound.Name.Equals(Name, StringComparison.OrdinalIgnoreCase))
+    End Sub
+
+    Private Shared Sub ChooseSound(ByVal Editor As Forms.Package, ByVal Name As String, ByVal FileName As String)
+        SelectEvent(Editor, Name)
+        AnswerFile(FileName)
+        Editor._ButtonSoundFile.PerformClick()
+    End Sub
+
+    Private Shared Function Current(ByVal EventKey As String) As String
+        Return CStr(Registry.GetValue("HKEY_CURRENT_USER\AppEvents\Schemes\Apps\" & EventKey & "\.Current", "", Nothing))
+    End Function
+
+    ' Job 4: what the editor is given is saved in the package file; after a restart the password
+    ' guards it, the editor shows the same values, and applying after editing writes its sounds.
+    <Fact>
+    Public Sub TheEditorSavesThePackageAndApplyFollows()
+        OpenMain()
+        Dim Made As SoundPackage = CreatePackage("Chimes", AddressOf FillEditor)
+        Assert.NotNull(Made.PreviewIcon)
+        Start()
+        OpenMain()
+
+        Dim Shown As String = Nothing
+        Answer("&Continue", Sub(f) CType(f, Forms.Password)._TextPassword.Text = "secret")
+        Answer("&OK", Sub(f)
+                          Dim Editor As Forms.Package = CType(f, Forms.Package)
+                          Shown = Editor._TextAuthor.Text & "|" & Editor._TextPreviewSound.Text & "|" & String.Join(",", Editor._TreeSounds.Nodes.Cast(Of TreeNode)().SelectMany(Function(g) g.Nodes.Cast(Of TreeNode)()).Select(Function(i) i.Text).Where(Function(t) Not t.EndsWith(Config.NoSoundLabel)).Select(Function(t) t.ToLower()).OrderBy(Function(t) t))
+                      End Sub)
+        Answer(Sound_Packager.My.Resources.ApplyEnhancedPackageText)
+        ClickItem(IndexOf("Chimes"), AddressOf EditIcon)
+
+        Assert.Equal("Ann|Asterisk.wav|close - maximize.wav,navigating - (windows default),open - minimize.wav", Shown)
+        Dim Live As String = Config.PackageLiveDataPath & "Chimes"
+        Assert.Equal(Live & "\Maximize.wav", Current(".Default\Close"))
+        Assert.Equal(Media & "Start Navigation.wav", Current("Explorer\Navigating"))
+        Assert.True(File.Exists(Home & "/.config/Jalmetro/SoundPackager/Packages/Chimes/Maximize.wav"))
+        Assert.Equal("Chimes", CStr(Registry.GetValue("HKEY_CURRENT_USER\AppEvents\Schemes", "", Nothing)))
+    End Sub
+
+End Class
