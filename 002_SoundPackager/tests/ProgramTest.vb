@@ -17,6 +17,8 @@ Public MustInherit Class ProgramTest
     Protected Main As Forms.Main
 
     Protected Sub New()
+        ' SavePackage moves into a package's folder, which is about to go.
+        Directory.SetCurrentDirectory(Home)
         For Each Folder As String In New String() {Home & "/.config/Jalmetro", Home & "/Jalmetro", Environment.GetEnvironmentVariable("ALLUSERSPROFILE")}
             If Directory.Exists(Folder) Then Directory.Delete(Folder, True)
         Next
