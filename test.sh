@@ -14,7 +14,7 @@ for tests in \
 do
   HOME="$profile" ALLUSERSPROFILE="$profile/AllUsers" SOUNDPACKAGER_OPENED="$profile/opened.txt" \
   ALSA_CONFIG_PATH="$root/stubs/asound.conf" PATH="$root/stubs/bin:$PATH" MONO_IOMAP=all \
-    xvfb-run -a mono "$(dirname "$tests")/xunit.console.exe" "$tests" -noshadow || status=1
+    timeout 1200 xvfb-run -a mono "$(dirname "$tests")/xunit.console.exe" "$tests" -noshadow || status=1
 done
 rm -rf "$profile"
 exit $status

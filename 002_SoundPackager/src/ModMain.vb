@@ -55,10 +55,15 @@ Module ModMain
     End Sub
 
     ''' <summary>
-    ''' Opens the address with the desktop's browser or mail program.
+    ''' Opens the address with the desktop's browser or mail program. Mono's shell-execute finds no
+    ''' program for an address, so there it goes to the desktop's opener, xdg-open.
     ''' </summary>
     Public Sub OpenWebsite(ByVal Url As String)
-        Process.Start(Url)
+        Try
+            Process.Start(Url)
+        Catch ex As System.ComponentModel.Win32Exception
+            Process.Start("xdg-open", """" & Url & """")
+        End Try
     End Sub
 
     Public Sub SetSystemFont(ByVal Form As Form)

@@ -1,9 +1,5 @@
-Imports Microsoft.Win32
-
 Public Class EditTests
     Inherits ProgramTest
-
-    ' Mono's registry gives key names in lower case, so events are matched ignoring case.
 
     ''' <summary>
     ''' Fills the editor as a user would: details, icon, preview sound, a password, two events
@@ -25,21 +21,6 @@ Public Class EditTests
         SelectEvent(Editor, "Navigating")
         Editor._ButtonSoundDefault.PerformClick()
     End Sub
-
-    Private Shared Sub SelectEvent(ByVal Editor As Forms.Package, ByVal Name As String)
-        Editor._Tabs.SelectedIndex = 1
-        Editor._TreeSounds.SelectedNode = Editor._TreeSounds.Nodes.Cast(Of TreeNode)().SelectMany(Function(g) g.Nodes.Cast(Of SoundListChildItem)()).First(Function(i) i.Sound.Name.Equals(Name, StringComparison.OrdinalIgnoreCase))
-    End Sub
-
-    Private Shared Sub ChooseSound(ByVal Editor As Forms.Package, ByVal Name As String, ByVal FileName As String)
-        SelectEvent(Editor, Name)
-        AnswerFile(FileName)
-        Editor._ButtonSoundFile.PerformClick()
-    End Sub
-
-    Private Shared Function Current(ByVal EventKey As String) As String
-        Return CStr(Registry.GetValue("HKEY_CURRENT_USER\AppEvents\Schemes\Apps\" & EventKey & "\.Current", "", Nothing))
-    End Function
 
     ' Job 4: what the editor is given is saved in the package file; after a restart the password
     ' guards it, the editor shows the same values, and applying after editing writes its sounds.

@@ -1,5 +1,3 @@
-Imports Microsoft.Win32
-
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 ''' <summary>
@@ -65,7 +63,15 @@ Public MustInherit Class ProgramTest
 
     ''' <summary>Answers the next file dialog with the given file.</summary>
     Protected Shared Sub AnswerFile(ByVal FileName As String)
-        Answer("Open", Sub(f) FindControl(Of ComboBox)(f, Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = FileName)
+        Answer("Open", Sub(f)
+                           ' Mono's dialog fills its folder view after it shows; an Open before
+                           ' that leaves the dialog hanging.
+                           For Settle As Integer = 1 To 20
+                               System.Windows.Forms.Application.DoEvents()
+                               Threading.Thread.Sleep(10)
+                           Next
+                           FindControl(Of ComboBox)(f, Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = FileName
+                       End Sub)
     End Sub
 
     ''' <summary>Clicks the list item at Index, at a point given from the item's bounds.</summary>
@@ -83,6 +89,32 @@ Public MustInherit Class ProgramTest
     Protected Function IndexOf(ByVal Name As String) As Integer
         Return ListedNames().IndexOf(Name)
     End Function
+
+    ' Mono's registry gives key names in lower case, so events are matched ignoring case.
+    Protected Shared Sub SelectEvent(ByVal Editor As Forms.Package, ByVal Name As String)
+        Editor._Tabs.SelectedIndex = 1
+        Editor._TreeSounds.SelectedNode = Editor._TreeSounds.Nodes.Cast(Of TreeNode)().SelectMany(Function(g) g.Nodes.Cast(Of SoundListChildItem)()).First(Function(i) i.Sound.Name.Equals(Name, StringComparison.OrdinalIgnoreCase))
+    End Sub
+
+    Protected Shared Sub ChooseSound(ByVal Editor As Forms.Package, ByVal Name As String, ByVal FileName As String)
+        SelectEvent(Editor, Name)
+        AnswerFile(FileName)
+        Editor._ButtonSoundFile.PerformClick()
+    End Sub
+
+    Protected Shared Function Current(ByVal EventKey As String) As String
+        Return CStr(Registry.GetValue("HKEY_CURRENT_USER\AppEvents\Schemes\Apps\" & EventKey & "\.Current", "", Nothing))
+    End Function
+
+    ''' <summary>The texts of a form's labels, joined, to read what a dialog says.</summary>
+    Protected Shared Function Texts(ByVal Parent As Control) As String
+        Return String.Join("|", Parent.Controls.Cast(Of Control)().Select(Function(c) If(TypeOf c Is Label, c.Text, Texts(c))).Where(Function(t) t.Length > 0))
+    End Function
+
+    ''' <summary>Waits until the desktop's opener (stubs/bin/xdg-open) was given the address.</summary>
+    Protected Shared Sub WaitForOpened(ByVal Address As String)
+        WaitFor(Function() File.Exists(Opened) AndAlso File.ReadAllText(Opened).Contains(Address))
+    End Sub
 
     Protected Sub ClickLeftbar(ByVal Text As String)
         Click(FindControl(Of Control)(Main._PanelLeftbar, Function(c) c.Text = Text))
@@ -105,6 +137,7 @@ Public MustInherit Class ProgramTest
     End Function
 
     Public Overridable Sub Dispose() Implements IDisposable.Dispose
+        ForgetAnswers()
         For Each f As Form In System.Windows.Forms.Application.OpenForms.Cast(Of Form)().ToList()
             f.Dispose()
         Next

@@ -7,14 +7,27 @@ Public Module DialogDriver
     ''' <summary>Whatever the answer's Before action threw, or Nothing.</summary>
     Public LastError As Exception
 
+    Private ReadOnly Pending As New List(Of Object)
+
+    ''' <summary>
+    ''' Answers are given in the order they were asked for: each waits until those before it
+    ''' have been given.
+    ''' </summary>
     Public Sub Answer(ByVal ButtonText As String, Optional ByVal Before As Action(Of Form) = Nothing)
+        Dim Token As New Object
+        Pending.Add(Token)
         Dim timer As New Timer With {.Interval = 50}
         AddHandler timer.Tick,
             Sub()
+                If Not Pending.Contains(Token) Then
+                    timer.Dispose()
+                    Return
+                End If
+                If Pending(0) IsNot Token Then Return
                 For Each f As Form In System.Windows.Forms.Application.OpenForms
                     Dim button As Button = FindControl(Of Button)(f, Function(b) b.Visible AndAlso b.Text = ButtonText)
                     If f.Visible AndAlso button IsNot Nothing Then
-                        timer.Stop()
+                        Pending.Remove(Token)
                         timer.Dispose()
                         Try
                             If Before IsNot Nothing Then Before(f)
@@ -27,6 +40,11 @@ Public Module DialogDriver
                 Next
             End Sub
         timer.Start()
+    End Sub
+
+    ''' <summary>Drops the answers not given yet.</summary>
+    Public Sub ForgetAnswers()
+        Pending.Clear()
     End Sub
 
     Public Function FindControl(Of T As Control)(ByVal Parent As Control, ByVal Match As Func(Of T, Boolean)) As T

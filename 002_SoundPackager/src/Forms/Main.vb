@@ -741,7 +741,7 @@ Public Class Main
         EmailProcess.StartInfo.FileName = "mailto:" & Config.CurrentSelectedPackage.Email
         EmailProcess.StartInfo.UseShellExecute = True
         Try
-            EmailProcess.Start()
+            OpenWebsite(EmailProcess.StartInfo.FileName)
         Catch ex As Exception
             ErrorMessage(My.Resources.EmailPackageAuthorText, My.Resources.UnableStartEmailClientText)
         End Try
