@@ -175,6 +175,14 @@ Partial Friend Class AppConfig
             End If
         End If
 
+        Dim ApplyOnEditString As String = _XmlMan.Item("SoundPackager/settings/applyedit", "", False)
+        Dim ApplyOnEditInt As Integer
+        Int32.TryParse(ApplyOnEditString, ApplyOnEditInt)
+
+        ' Same parse as ranfirst below, and read before its first-run save, which writes it back.
+        ' VerifySettings seeds applyedit with "1", so a fresh file gives True.
+        _ApplyOnEdit = ApplyOnEditInt
+
         Dim RanFirstValue As String = _XmlMan.Item("SoundPackager/settings/ranfirst", "", False)
         Dim RanFirstValueInt As Integer
 
@@ -195,14 +203,6 @@ Partial Friend Class AppConfig
         _XmlTrialStartDate = _XmlMan.Item("SoundPackager/settings/std", "", False)
         ' Read from repeated package children under installed, one entry per node.
         _InstalledPackages = _XmlMan.ListValues("SoundPackager/settings/installed/package")
-
-        Dim ApplyOnEditString As String = _XmlMan.Item("SoundPackager/settings/applyedit", "", False)
-        Dim ApplyOnEditInt As Integer
-        Int32.TryParse(ApplyOnEditString, ApplyOnEditInt)
-
-        ' Same parse as ranfirst. VerifySettings seeds applyedit with "1", so a fresh file gives
-        ' True.
-        _ApplyOnEdit = ApplyOnEditInt
 
     End Sub
 

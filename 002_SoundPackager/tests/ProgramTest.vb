@@ -17,10 +17,14 @@ Public MustInherit Class ProgramTest
     Protected Sub New()
         ' SavePackage moves into a package's folder, which is about to go.
         Directory.SetCurrentDirectory(Home)
+        ' Mono's file dialog may open on the desktop folder and stops to say when there is none.
+        Directory.CreateDirectory(Home & "/Desktop")
         For Each Folder As String In New String() {Home & "/.config/Jalmetro", Home & "/Jalmetro", Environment.GetEnvironmentVariable("ALLUSERSPROFILE")}
             If Directory.Exists(Folder) Then Directory.Delete(Folder, True)
         Next
-        If File.Exists(Opened) Then File.Delete(Opened)
+        For Each Left As String In Directory.GetFiles(Home, "*.soundpack").Concat({Opened})
+            File.Delete(Left)
+        Next
         Registry.CurrentUser.DeleteSubKeyTree("AppEvents", False)
         RegistrySeed.RegistrySeed.Seed(Media)
         Sound_Packager.My.MySettings.Default.Reset()
