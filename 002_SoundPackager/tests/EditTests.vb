@@ -49,4 +49,18 @@ Public Class EditTests
         Assert.Equal("Chimes", CStr(Registry.GetValue("HKEY_CURRENT_USER\AppEvents\Schemes", "", Nothing)))
     End Sub
 
+    ' A wrong password is refused and the editor stays closed.
+    <Fact>
+    Public Sub AWrongPasswordIsRefused()
+        OpenMain()
+        CreatePackage("Chimes", Sub(Editor) Editor._TextPassword.Text = "secret")
+        Dim Refused As String = Nothing
+        Answer("&Continue", Sub(f) CType(f, Forms.Password)._TextPassword.Text = "Secret")
+        Answer("OK", Sub(f) Refused = Texts(f))
+        ClickItem(IndexOf("Chimes"), AddressOf EditIcon)
+
+        Assert.Contains(Sound_Packager.My.Resources.InvalidPasswordText, Refused)
+        Assert.False(System.Windows.Forms.Application.OpenForms.OfType(Of Forms.Package)().Any())
+    End Sub
+
 End Class

@@ -21,4 +21,16 @@ Public Class StartTests
         Assert.Contains("Shared.soundpack", Config.InstalledPackages)
     End Sub
 
+    ' A package file that does not decrypt is left out of the list; the others still load.
+    <Fact>
+    Public Sub APackageThatDoesNotDecryptIsLeftOut()
+        OpenMain()
+        CreatePackage("Chimes")
+        File.WriteAllBytes(Config.MyPackagesPath & "Broken.soundpack", Enumerable.Range(0, 256).Select(Function(i) CByte(i)).ToArray())
+        Start()
+        OpenMain()
+
+        Assert.Equal(New String() {"Windows Default", "Chimes"}, ListedNames())
+    End Sub
+
 End Class
