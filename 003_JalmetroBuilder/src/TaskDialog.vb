@@ -184,7 +184,7 @@ Public Class TaskDialog
         dialog.Title = DialogTitle
         dialog.Instruction = Instruction
         dialog.Message = Message
-        dialog.Icon = CType(Icon, TaskIcon)
+        dialog.Icon = ToTaskIcon(Icon)
         dialog.Buttons = Buttons
         Return dialog.ShowForm()
     End Function
@@ -886,7 +886,7 @@ Public Class TaskDialog
             Return CType(_DialogFooterIcon, MessageBoxIcon)
         End Get
         Set(ByVal Value As MessageBoxIcon)
-            _DialogFooterIcon = CType(Value, TaskIcon)
+            _DialogFooterIcon = ToTaskIcon(Value)
         End Set
     End Property
 
@@ -1021,6 +1021,19 @@ Public Class TaskDialog
             End If
         End Set
     End Property
+
+    ''' <summary>
+    ''' The TaskIcon that shows a MessageBoxIcon; the two enums' values differ.
+    ''' </summary>
+    Private Shared Function ToTaskIcon(ByVal Icon As MessageBoxIcon) As TaskIcon
+        Select Case Icon
+            Case MessageBoxIcon.None : Return TaskIcon.None
+            Case MessageBoxIcon.Error : Return TaskIcon.Error
+            Case MessageBoxIcon.Question : Return TaskIcon.Question
+            Case MessageBoxIcon.Warning : Return TaskIcon.Warning
+            Case Else : Return TaskIcon.Information
+        End Select
+    End Function
 
     ''' <summary>
     ''' Converts the enum for the Win32 call.
