@@ -6,26 +6,15 @@
    marshalling of the VB structures gives on x86-64 Linux; strings are UTF-16. */
 #include <stdint.h>
 #include <stdlib.h>
-#include <string.h>
 #include <sys/stat.h>
 
-#define TRUST_E_PROVIDER_UNKNOWN ((int32_t)0x800B0001)
 #define TRUST_E_NOSIGNATURE ((int32_t)0x800B0100)
-#define E_INVALIDARG ((int32_t)0x80070057)
-#define WTD_CHOICE_FILE 1
-
-typedef struct {
-    uint32_t Data1;
-    uint16_t Data2;
-    uint16_t Data3;
-    uint8_t Data4[8];
-} GUID;
 
 typedef struct {
     uint32_t cbStruct;
     const uint16_t *pcwszFilePath;
     void *hFile;
-    GUID *pgKnownSubject;
+    void *pgKnownSubject;
 } WINTRUST_FILE_INFO;
 
 typedef struct {
@@ -42,10 +31,6 @@ typedef struct {
     uint32_t dwProvFlags;
     uint32_t dwUIContext;
 } WINTRUST_DATA;
-
-/* WINTRUST_ACTION_GENERIC_VERIFY_V2, the only policy provided. */
-static const GUID generic_verify_v2 = {
-    0x00AAC56B, 0xCD44, 0x11D0, {0x8C, 0xC2, 0x00, 0xC0, 0x4F, 0xC2, 0x95, 0xEE}};
 
 /* UTF-16 to UTF-8, with every backslash turned into '/'. The caller frees the result. */
 static char *path_from_utf16(const uint16_t *s)
@@ -79,17 +64,12 @@ static char *path_from_utf16(const uint16_t *s)
     return out;
 }
 
-int32_t WinVerifyTrust(void *hwnd, GUID *pgActionID, WINTRUST_DATA *pWVTData)
+int32_t WinVerifyTrust(void *hwnd, void *pgActionID, WINTRUST_DATA *pWVTData)
 {
     (void)hwnd;
-    if (!pgActionID || memcmp(pgActionID, &generic_verify_v2, sizeof(GUID)) != 0)
-        return TRUST_E_PROVIDER_UNKNOWN;
-    if (!pWVTData || pWVTData->dwUnionChoice != WTD_CHOICE_FILE || !pWVTData->pFile ||
-        !pWVTData->pFile->pcwszFilePath)
-        return E_INVALIDARG;
-
+    (void)pgActionID;
     char *path = path_from_utf16(pWVTData->pFile->pcwszFilePath);
-    if (!path) return E_INVALIDARG;
+    if (!path) return TRUST_E_NOSIGNATURE;
     struct stat st;
     int found = stat(path, &st) == 0 && S_ISREG(st.st_mode);
     free(path);
