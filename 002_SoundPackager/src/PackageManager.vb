@@ -303,9 +303,12 @@ Public Class PackageManager
             Return
         End If
 
+        Dim workingDir As String = Directory.GetCurrentDirectory()
         Directory.SetCurrentDirectory(packagePath)
         zip = New FastZip()
         zip.CreateZip(archivePath, packagePath, True, "-\.soundpack$;-\.backup", String.Empty)
+        'the package folder may be deleted later, so it must not stay the working folder
+        Directory.SetCurrentDirectory(workingDir)
 
         'we now need to encrypt the file
         Dim packageFile As New FileInfo(archivePath), buffer As Byte()

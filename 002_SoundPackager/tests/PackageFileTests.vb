@@ -77,4 +77,18 @@ Public Class PackageFileTests
         If FileLeft IsNot Nothing Then Assert.True(File.Exists(Config.MyPackagesPath & FileLeft))
     End Sub
 
+    ' A package saved in this run and then removed leaves the program able to import another.
+    <Fact>
+    Public Sub AnotherPackageImportsAfterOneSavedInThisRunIsRemoved()
+        OpenMain()
+        Dim Outside As String = PackageElsewhere("Bells")
+        CreatePackage("Chimes")
+        Answer("Remove from List")
+        Main._ButtonRemove.PerformClick()
+        AnswerFile(Outside)
+        Main._ButtonOpen.PerformClick()
+
+        Assert.Contains("Bells", ListedNames())
+    End Sub
+
 End Class

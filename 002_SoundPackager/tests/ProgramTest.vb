@@ -15,8 +15,6 @@ Public MustInherit Class ProgramTest
     Protected Main As Forms.Main
 
     Protected Sub New()
-        ' SavePackage moves into a package's folder, which is about to go.
-        Directory.SetCurrentDirectory(Home)
         ' Mono's file dialog may open on the desktop folder and stops to say when there is none.
         Directory.CreateDirectory(Home & "/Desktop")
         For Each Folder As String In New String() {Home & "/.config/Jalmetro", Home & "/Jalmetro", Environment.GetEnvironmentVariable("ALLUSERSPROFILE")}
