@@ -61,32 +61,20 @@ Namespace Global.Jalmetro
 
         ''' <summary>
         ''' The text of the first node at XPath, or DefaultValue when there is none. Setting writes
-        ''' the text of that node; with CreateIfMissing a missing node is first created under its
-        ''' parent path, otherwise a missing node is left alone.
+        ''' the text of that node; a missing node is left alone. Every caller passes False for
+        ''' CreateIfMissing.
         ''' </summary>
         Public Property Item(ByVal XPath As String, ByVal DefaultValue As String, ByVal CreateIfMissing As Boolean) As String
             Get
                 Dim node As XmlNode = _Doc.SelectSingleNode(XPath)
-                If node Is Nothing Then
-                    If CreateIfMissing Then CreatePathNode(XPath, DefaultValue)
-                    Return DefaultValue
-                End If
+                If node Is Nothing Then Return DefaultValue
                 Return node.InnerText
             End Get
             Set(ByVal value As String)
                 Dim node As XmlNode = _Doc.SelectSingleNode(XPath)
-                If node IsNot Nothing Then
-                    node.InnerText = value
-                ElseIf CreateIfMissing Then
-                    CreatePathNode(XPath, value)
-                End If
+                If node IsNot Nothing Then node.InnerText = value
             End Set
         End Property
-
-        Private Sub CreatePathNode(ByVal XPath As String, ByVal Value As String)
-            Dim cut As Integer = XPath.LastIndexOf("/"c)
-            If cut > 0 Then CreateNode(XPath.Substring(cut + 1), XPath.Substring(0, cut), Value)
-        End Sub
 
         Public Function NodeExists(ByVal XPath As String) As Boolean
             Return _Doc.SelectSingleNode(XPath) IsNot Nothing
