@@ -243,9 +243,9 @@ Public Class TaskDialog
             button.Height = _ButtonHeight
             button.Width = _ButtonWidth
             ' GrowOnly with AutoSize keeps every button at least _ButtonWidth wide and widens
-            ' it only for longer text.
+            ' it only for longer text; without AutoSizeButtons each stays _ButtonWidth wide.
             button.AutoSizeMode = System.Windows.Forms.AutoSizeMode.GrowOnly
-            button.AutoSize = True
+            button.AutoSize = _AutoSizeButton
 
             button.Text = ButtonText
             buttonList.Add(button)
@@ -327,8 +327,9 @@ Public Class TaskDialog
         If _ShowMoreInfo = True Then
             Dim firstButton As Button = CType(buttonList(0), Button)
 
-            'Need to compare the more info button to the first button
-            If _MoreInfoLabel.Left + _MoreInfoLabel.Width > firstButton.Left - _Padding Then
+            ' A check box holds the place left of the buttons, so the toggle then takes its own row
+            ' below them; else it moves there only when it would reach the first button.
+            If _ShowCheckbox OrElse _MoreInfoLabel.Left + _MoreInfoLabel.Width > firstButton.Left - _Padding Then
                 _MoreInfoButton.Top = _ButtonsBottom
                 _MoreInfoLabel.Top = _ButtonsBottom
                 _ButtonsBottom += _MoreInfoLabel.Height + _SpaceBetweenTextAndButtons
@@ -551,7 +552,7 @@ Public Class TaskDialog
                 .DrawLine(SystemPens.ControlLightLight, 0, _ButtonsBottom + 2, _Form.ClientSize.Width, _ButtonsBottom + 2)
                 If _DialogFooterIcon <> TaskIcon.None Then
                     ' Draws the footer icon at 16 x 16, aligned with the footer's top.
-                    .DrawImage(_FooterIcon.ToBitmap(), 20, _Footer.Top, 16, 16)
+                    .DrawIcon(_FooterIcon, New Rectangle(20, _Footer.Top, 16, 16))
                 End If
             End If
         End With
@@ -883,7 +884,7 @@ Public Class TaskDialog
     ''' </summary>
     Public Property FooterIcon() As MessageBoxIcon
         Get
-            Return CType(_DialogFooterIcon, MessageBoxIcon)
+            Return [Enum].GetValues(GetType(MessageBoxIcon)).Cast(Of MessageBoxIcon)().FirstOrDefault(Function(i) ToTaskIcon(i) = _DialogFooterIcon)
         End Get
         Set(ByVal Value As MessageBoxIcon)
             _DialogFooterIcon = ToTaskIcon(Value)
@@ -1014,7 +1015,7 @@ Public Class TaskDialog
             _ShowCopyMessage = Value
             'make sure that we don't add more than one of these messages
             If Value Then
-                _DialogTitle = _DialogTitle & Space(10) & "(Control + C to copy)"
+                _DialogTitle = _DialogTitle.Replace(Space(10) & "(Control + C to copy)", String.Empty) & Space(10) & "(Control + C to copy)"
             Else
                 ' Removes the hint only when it matches the appended suffix exactly.
                 _DialogTitle = _DialogTitle.Replace(Space(10) & "(Control + C to copy)", String.Empty)

@@ -61,17 +61,19 @@ Public Class TaskDialogTests
         Assert.Equal("OK", dialog.Show())
         Assert.Null(LastError)
         Assert.Equal("See help now|4|https://x.example", Footer)
+        Assert.Equal(MessageBoxIcon.Information, dialog.FooterIcon)
     End Sub
 
     <Fact>
     Public Sub MoreInformationShowsAndHidesTheDetails()
-        Dim dialog As New TaskDialog With {.Title = "T", .Instruction = "I", .Message = "M", .MoreInformation = "The details"}
+        Dim dialog As New TaskDialog With {.Title = "T", .Instruction = "I", .Message = "M", .MoreInformation = "The details", .CheckboxText = "Remember"}
         dialog.Buttons = New String() {"OK"}
         Dim Seen As New List(Of Boolean)
         Answer("OK", Sub(f)
                          Dim Details As TextBox = FindControl(Of TextBox)(f, Function(t) t.Text = "The details")
                          Dim Toggle As MoreInfoButton = FindControl(Of MoreInfoButton)(f, Function(b) True)
                          Dim Height As Integer = f.Height
+                         Seen.Add(FindControl(Of CheckBox)(f, Function(c) True).Bounds.IntersectsWith(Toggle.Bounds))
                          Seen.Add(Details.Visible)
                          Toggle.PerformClick()
                          Seen.Add(Details.Visible AndAlso f.Height > Height AndAlso Toggle.State = MoreInfoButton.ButtonState.Less)
@@ -79,7 +81,7 @@ Public Class TaskDialogTests
                          Seen.Add(Details.Visible OrElse f.Height <> Height)
                      End Sub)
         dialog.Show()
-        Assert.Equal(New Boolean() {False, True, False}, Seen.ToArray())
+        Assert.Equal(New Boolean() {False, False, True, False}, Seen.ToArray())
     End Sub
 
     <Fact>
