@@ -9,6 +9,7 @@ Partial Class About
             If disposing AndAlso components IsNot Nothing Then
                 components.Dispose()
             End If
+            If disposing Then _HeaderBrush.Dispose() : _JalmetroTag.Dispose()
         Finally
             MyBase.Dispose(disposing)
         End Try

@@ -9,6 +9,7 @@ Partial Class Advanced
             If disposing AndAlso components IsNot Nothing Then
                 components.Dispose()
             End If
+            If disposing Then _HeaderBrush.Dispose()
         Finally
             MyBase.Dispose(disposing)
         End Try

@@ -136,7 +136,9 @@ Partial Friend Class AppConfig
 
         If _XmlMan.XmlError Then
             ModMain.ErrorMessage(My.Resources.ConfigurationErrorText, My.Resources.LoadingConfigErrorText & vbCrLf & vbCrLf & My.Resources.SoundPackagerWillNowCloseText)
-            System.Windows.Forms.Application.Exit()
+            ' The program's own Exit ends the process, so the broken file is neither read nor
+            ' saved.
+            Application.Exit()
         End If
     End Sub
 

@@ -314,7 +314,7 @@ Public Class PackageManager
         Dim packageFile As New FileInfo(archivePath), buffer As Byte()
         buffer = New Byte(CInt(packageFile.Length - 1)) {}
         Using fs As New FileStream(archivePath, FileMode.Open, FileAccess.Read)
-            fs.Read(buffer, 0, CInt(packageFile.Length - 1))
+            fs.Read(buffer, 0, buffer.Length)
         End Using
 
         Dim encrypted As Byte()
@@ -640,6 +640,7 @@ Public Class PackageManager
 
         Dim regKey As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("AppEvents\Schemes", True)
         Dim schemeName As String = regKey.GetValue(Nothing, String.Empty)
+        regKey.Close()
         If (schemeName Is Nothing) Then schemeName = String.Empty
         For c As Integer = 0 To ModMain.Config.Packages.Count - 1
             With ModMain.Config.Packages.Item(c)
@@ -806,6 +807,7 @@ Public Class PackageManager
         Dim defaultKey As Microsoft.Win32.RegistryKey, currentKey As Microsoft.Win32.RegistryKey
         Dim defaultSound As String
         appNames = regKey.GetSubKeyNames()
+        regKey.Close()
         If (appNames Is Nothing OrElse appNames.Length = 0) Then
             Debug.WriteLine("(appNames is nothing)")
             PackageManager.SetDefaultError(errorMsg & My.Resources.Line3Text)
@@ -817,13 +819,13 @@ Public Class PackageManager
             If (regKey Is Nothing) Then
                 Debug.WriteLine("(regKey3 is nothing)")
                 PackageManager.SetDefaultError(errorMsg & My.Resources.Line4Text)
-                regKey.Close()
                 Return
             End If
             Dim actionKeys() As String
             actionKeys = regKey.GetSubKeyNames()
 
             If (actionKeys Is Nothing OrElse actionKeys.Length = 0) Then
+                regKey.Close()
                 Continue For
             End If
 
@@ -839,7 +841,8 @@ Public Class PackageManager
                 currentKey = nameKey.OpenSubKey(".Current", True)
 
                 If (currentKey Is Nothing) Then
-
+                    If (defaultKey IsNot Nothing) Then defaultKey.Close()
+                    nameKey.Close()
                     Continue For
 
                 End If
@@ -927,6 +930,7 @@ Public Class PackageManager
         Dim soundFile As New FileInfo(FilePath)
         If (Not soundFile.Exists) Then
             ModMain.ErrorMessage(My.Resources.SoundErrorText, String.Format(My.Resources.FileDoesNotExistFormatText, soundFile.Name))
+            Return
         End If
 
         Try

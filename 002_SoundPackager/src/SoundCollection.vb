@@ -434,7 +434,7 @@ Public Class SystemSound
 
             ' The label for the Windows default copies whatever the event's own .Default key
             ' holds. If .Default or its value is missing, an empty string is written instead.
-            If (Me._SchemeSound.Equals(ModMain.Config.WindowsDefaultLabel)) Then
+            If (ModMain.Config.WindowsDefaultLabel.Equals(Me._SchemeSound)) Then
                 Dim RegKeyDefaultSound As Microsoft.Win32.RegistryKey = RegKey.OpenSubKey(".Default")
 
                 If (RegKeyDefaultSound Is Nothing) Then
@@ -444,6 +444,7 @@ Public Class SystemSound
 
                     If (DefaultValue Is Nothing) Then DefaultValue = String.Empty
                     SchemeSoundToSet = DefaultValue
+                    RegKeyDefaultSound.Close()
                 End If
             ElseIf Not String.IsNullOrEmpty(Me._SchemeSound) Then
                 ' Any other non-empty sound is stored as a full file path under the live data
@@ -603,11 +604,13 @@ Public Class SystemSoundGroup
 
         ' Makes sure the group key exists before each sound opens or creates its own event key
         ' under it.
-        If (ThisKey Is Nothing) Then Microsoft.Win32.Registry.CurrentUser.CreateSubKey(Me._RegistryPath)
+        If (ThisKey Is Nothing) Then ThisKey = Microsoft.Win32.Registry.CurrentUser.CreateSubKey(Me._RegistryPath)
 
         For lp As Integer = 0 To Me._Sounds.Count - 1
             Me._Sounds(lp).Apply(applyType)
         Next
+
+        ThisKey.Close()
     End Sub
 
     ''' <summary>
@@ -622,7 +625,7 @@ Public Class SystemSoundGroup
         Dim SubKeyNames() As String = ThisKey.GetSubKeyNames()
 
         If (SubKeyNames IsNot Nothing) Then
-            If (SubKeyNames.Length = 0) Then Exit Sub
+            If (SubKeyNames.Length = 0) Then ThisKey.Close() : Exit Sub
 
             For lp As Integer = 0 To SubKeyNames.Length - 1
                 Dim SubKey As Microsoft.Win32.RegistryKey
@@ -634,11 +637,13 @@ Public Class SystemSoundGroup
                     ThisSubKey = SubKey.OpenSubKey(Me._SystemSchemeName, True)
 
                     If (ThisSubKey IsNot Nothing) Then
+                        ThisSubKey.Close()
                         Try
                             SubKey.DeleteSubKeyTree(Me._SystemSchemeName)
                         Catch
                         End Try
                     End If
+                    SubKey.Close()
                 End If
             Next
 
@@ -659,7 +664,7 @@ Public Class SystemSoundGroup
         Dim SubKeyNames() As String = ThisKey.GetSubKeyNames()
 
         If (SubKeyNames IsNot Nothing) Then
-            If (SubKeyNames.Length = 0) Then Exit Sub
+            If (SubKeyNames.Length = 0) Then ThisKey.Close() : Exit Sub
 
             For lp As Integer = 0 To SubKeyNames.Length - 1
                 Dim SubKey As Microsoft.Win32.RegistryKey = Nothing
@@ -672,7 +677,9 @@ Public Class SystemSoundGroup
 
                     If (ThisSubKey IsNot Nothing) Then
                         ThisSubKey.SetValue(String.Empty, String.Empty)
+                        ThisSubKey.Close()
                     End If
+                    SubKey.Close()
                 End If
             Next
 

@@ -28,6 +28,18 @@ Public Class ApplyTests
         Assert.Equal("Chimes", CStr(Registry.GetValue("HKEY_CURRENT_USER\AppEvents\Schemes\Names\Chimes", "", Nothing)))
     End Sub
 
+    ' A scheme key without a value loads as no sound, which applies as an empty one.
+    <Fact>
+    Public Sub ASchemeKeyWithoutAValueAppliesAsNoSound()
+        Registry.CurrentUser.CreateSubKey("AppEvents\Schemes\Apps\.Default\Close\Chimes").Close()
+        Dim Group As New SystemSoundGroup("AppEvents\Schemes\Apps\.Default", ".Default", ".Default", "Chimes")
+        Group.LoadSounds(True)
+        Group.Apply(PackageManager.ApplyPackageType.Enhanced)
+
+        Assert.Equal(String.Empty, SchemeValue(".Default\Close"))
+        Assert.Equal(String.Empty, Current(".Default\Close"))
+    End Sub
+
     ' With a package applied and the prompt on, the backup question comes first; a Normal apply
     ' leaves the enhanced events' .Current empty and sets the others.
     <Fact>

@@ -57,6 +57,7 @@ Public Class EditTests
         Dim Refused As String = Nothing
         Answer("&Continue", Sub(f) CType(f, Forms.Password)._TextPassword.Text = "Secret")
         Answer("OK", Sub(f) Refused = Texts(f))
+        Answer("Cancel")
         ClickItem(IndexOf("Chimes"), AddressOf EditIcon)
 
         Assert.Contains(Sound_Packager.My.Resources.InvalidPasswordText, Refused)

@@ -24,7 +24,8 @@ Public Class PackageFileTests
         Assert.False(File.Exists(Outside))
     End Sub
 
-    ' A double-click on empty list space opens the import dialog; a dropped .soundpack is imported.
+    ' A double-click on empty list space opens the import dialog; a dropped .soundpack is imported,
+    ' and one whose name is taken is refused.
     <Fact>
     Public Sub ADoubleClickOnEmptySpaceOpensImportAndADroppedPackageIsImported()
         OpenMain()
@@ -39,6 +40,13 @@ Public Class PackageFileTests
         GetType(Form).GetMethod("OnDragDrop", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Main, New Object() {New DragEventArgs(Drop, 0, 0, 0, DragDropEffects.Copy, DragDropEffects.Copy)})
         Assert.Equal("Bells", Config.CurrentSelectedPackage.Name)
         Assert.True(File.Exists(Config.MyPackagesPath & "Bells.soundpack"))
+
+        File.Copy(Config.MyPackagesPath & "Bells.soundpack", Outside)
+        Dim Refused As String = Nothing
+        Answer("OK", Sub(f) Refused = Texts(f))
+        GetType(Form).GetMethod("OnDragDrop", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Main, New Object() {New DragEventArgs(Drop, 0, 0, 0, DragDropEffects.Copy, DragDropEffects.Copy)})
+        Assert.Contains(Sound_Packager.My.Resources.ImportPackageError, Refused)
+        Assert.True(File.Exists(Outside))
     End Sub
 
     ' Job 8: Copy adds "Copy of" the package, and a package whose author allows no copies keeps

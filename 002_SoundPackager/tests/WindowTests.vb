@@ -2,7 +2,7 @@ Public Class WindowTests
     Inherits ProgramTest
 
     ' Job 11: the item's small icons show the notes as a tooltip, open the e-mail and the website,
-    ' and play the preview sound (a missing one is reported, and that it cannot be played).
+    ' and play the preview sound (a missing one is reported, and not played).
     <Fact>
     Public Sub TheSmallIconsShowNotesOpenMailAndWebsiteAndPlayThePreview()
         OpenMain()
@@ -27,10 +27,12 @@ Public Class WindowTests
         ClickItem(IndexOf("Bells"), Inside(Item.PreviewIconRect))
         File.Delete(PackageManager.GetCurrentPackagePath() & "Asterisk.wav")
         Dim Reported As String = Nothing
+        Dim ReportedAgain As Boolean
         Answer("OK", Sub(f) Reported = Texts(f))
-        Answer("OK")
+        Answer("OK", Sub(f) ReportedAgain = True)
         ClickItem(IndexOf("Bells"), Inside(Item.PreviewIconRect))
         Assert.Contains(String.Format(Sound_Packager.My.Resources.FileDoesNotExistFormatText, "Asterisk.wav"), Reported)
+        Assert.False(ReportedAgain)
     End Sub
 
     ' Job 12: Advanced saves its options; a new packages folder reloads the list from it, and a

@@ -116,10 +116,10 @@ Public Class Backups
         Try
             'Delete backup
             If Backup.Original = False Then Backup.File.Delete()
+            'Remove backup from list
+            _ListBackups.Items.Remove(Backup)
         Catch
         End Try
-        'Remove backup from list
-        _ListBackups.Items.Remove(Backup)
     End Sub
 
     Private Sub _ButtonRemoveAll_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles _ButtonRemoveAll.Click

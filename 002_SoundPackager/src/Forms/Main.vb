@@ -270,17 +270,21 @@ Public Class Main
         LoadThread.Start()
     End Sub
     Private Sub LoadThemes_Thread()
-        PackageManager.CopyDefaultPackages()
-        PackageManager.LoadPackages(AddressOf LoadPackageCallback)
-        ' After the form is disposed, the panel can no longer be invoked, so the thread stops
-        ' before hiding it.
-        If _Disposing = True Then
-            Exit Sub
-        End If
-        Dim ProgressHide As ProgressHideDelegate = AddressOf ProgressHideMethod
-        _PanelProgress.Invoke(ProgressHide)
-        ' The applied package is only looked up when none is recorded yet.
-        If Config.CurrentAppliedPackage Is Nothing Then Config.CurrentAppliedPackage = PackageManager.GetAppliedPackage()
+        Try
+            PackageManager.CopyDefaultPackages()
+            PackageManager.LoadPackages(AddressOf LoadPackageCallback)
+            ' After the form is disposed, the panel can no longer be invoked, so the thread stops
+            ' before hiding it.
+            If _Disposing = True Then
+                Exit Sub
+            End If
+            Dim ProgressHide As ProgressHideDelegate = AddressOf ProgressHideMethod
+            _PanelProgress.Invoke(ProgressHide)
+            ' The applied package is only looked up when none is recorded yet.
+            If Config.CurrentAppliedPackage Is Nothing Then Config.CurrentAppliedPackage = PackageManager.GetAppliedPackage()
+        Catch When _Disposing
+            ' The window was closed between a check above and its Invoke; the loading just stops.
+        End Try
     End Sub
 
     ''' <summary>
@@ -328,8 +332,13 @@ Public Class Main
                     End If
                     Dim NewPackagePath As String = Config.MyPackagesPath & NewPackage.Name
                     ' MoveTo removes the file from where it was dropped. If a file with the same
-                    ' name already exists in MyPackagesPath, the move throws.
-                    NewPackage.MoveTo(NewPackagePath)
+                    ' name already exists in MyPackagesPath, the move throws and nothing is added.
+                    Try
+                        NewPackage.MoveTo(NewPackagePath)
+                    Catch ex As Exception
+                        ErrorMessage(My.Resources.ImportSoundPackageText, My.Resources.ImportPackageError & vbCrLf & vbCrLf & NewPackage.FullName & vbCrLf & vbCrLf & My.Resources.ImportPermissionCheckText)
+                        Exit Sub
+                    End Try
                     NewPackage = New FileInfo(NewPackagePath)
                     If _CurrentPanel IsNot _PanelPackages Then
                         PanelButton_Click(_NewPackageButton, Nothing)
@@ -483,7 +492,7 @@ Public Class Main
             Exit Sub
         End If
         Dim CurrentPackage As ListPackagesItem = CType(_ListPackages.Items(_ListPackages.SelectedIndex), ListPackagesItem)
-        Dim EditButtonRect As Rectangle = New Rectangle(e.Bounds.Width - 8 - _ListEditIcon.Width, e.Bounds.Y + 8, _ListEditIcon.Width, _ListEditIcon.Height)
+        Dim EditButtonRect As Rectangle = New Rectangle(e.Bounds.Width - 8 - _ListEditIcon.Width, e.Bounds.Y + 4, _ListEditIcon.Width, _ListEditIcon.Height)
         Dim ApplyButtonRect As Rectangle = New Rectangle(EditButtonRect.X - 4 - _ListApplyIcon.Width, e.Bounds.Y + 4, _ListApplyIcon.Width, _ListApplyIcon.Height)
         If EditButtonRect.Contains(e.ClickLocation) Then
             If Not String.IsNullOrEmpty(Config.CurrentSelectedPackage.Password) Then
@@ -563,7 +572,7 @@ Public Class Main
             Exit Sub
         End If
         Dim CurrentPackage As ListPackagesItem = CType(_ListPackages.Items(_ListPackages.SelectedIndex), ListPackagesItem)
-        Dim EditButtonRect As Rectangle = New Rectangle(e.Bounds.Width - 8 - _ListEditIcon.Width, e.Bounds.Y + 8, _ListEditIcon.Width, _ListEditIcon.Height)
+        Dim EditButtonRect As Rectangle = New Rectangle(e.Bounds.Width - 8 - _ListEditIcon.Width, e.Bounds.Y + 4, _ListEditIcon.Width, _ListEditIcon.Height)
         Dim ApplyButtonRect As Rectangle = New Rectangle(EditButtonRect.X - 4 - _ListApplyIcon.Width, e.Bounds.Y + 4, _ListApplyIcon.Width, _ListApplyIcon.Height)
         ' Flags are cleared on every move, so only the icon under the pointer is marked.
         ResetListOverFlags()
@@ -759,11 +768,12 @@ Public Class Main
         DeploySpDlg.Filter = My.Resources.SoundPackagesFileFilter
         DeploySpDlg.RestoreDirectory = True
         DeploySpDlg.Title = My.Resources.DeploySoundPackageText
-        DeploySpDlg.CheckFileExists = True
+        DeploySpDlg.CheckFileExists = False
         DeploySpDlg.CheckPathExists = True
         If DeploySpDlg.ShowDialog = System.Windows.Forms.DialogResult.OK Then
             Dim CurrentSp As New FileInfo(Config.CurrentSelectedPackage.FilePath)
-            CurrentSp.CopyTo(DeploySpDlg.FileName)
+            ' The dialog has asked before an existing file is replaced.
+            CurrentSp.CopyTo(DeploySpDlg.FileName, True)
         End If
     End Sub
 

@@ -31,7 +31,7 @@ Partial Class Password
         '
         '_ButtonContinue
         '
-        Me._ButtonContinue.DialogResult = System.Windows.Forms.DialogResult.Cancel
+        Me._ButtonContinue.DialogResult = System.Windows.Forms.DialogResult.None
         resources.ApplyResources(Me._ButtonContinue, "_ButtonContinue")
         Me._ButtonContinue.Name = "_ButtonContinue"
         Me._ButtonContinue.UseVisualStyleBackColor = True

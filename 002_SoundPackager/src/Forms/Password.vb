@@ -50,8 +50,8 @@ Public Class Password
             Return
         End If
 
-        ' The designer gives Continue a DialogResult of Cancel, so OK is reported only from here,
-        ' after a match.
+        ' Continue carries no DialogResult of its own, so OK is reported only from here, after a
+        ' match.
         Me.DialogResult = Windows.Forms.DialogResult.OK
         Me.Close()
 
