@@ -9,7 +9,7 @@ here="$(cd "$(dirname "$0")" && pwd)"
 build() {
     log="$(dotnet build -nologo -v q "$1" 2>&1)" || { printf '%s\n' "$log" >&2; exit 1; }
 }
-build "$here/002_SoundPackager/src/SoundPackager.vbproj"
+build "$here/SoundPackager/src/SoundPackager.vbproj"
 build "$here/stubs/RegistrySeed/RegistrySeed.vbproj"
 
 export MONO_IOMAP=all
@@ -21,6 +21,6 @@ export ALLUSERSPROFILE="${ALLUSERSPROFILE:-$HOME/.soundpackager/AllUsers}"
 mono "$here/stubs/RegistrySeed/bin/Debug/net48/RegistrySeed.exe" "$HOME/.soundpackager/Media"
 
 if [ -z "$DISPLAY" ]; then
-    exec xvfb-run -a mono "$here/002_SoundPackager/src/bin/Debug/net48/SoundPackager.exe" "$@"
+    exec xvfb-run -a mono "$here/SoundPackager/src/bin/Debug/net48/SoundPackager.exe" "$@"
 fi
-exec mono "$here/002_SoundPackager/src/bin/Debug/net48/SoundPackager.exe" "$@"
+exec mono "$here/SoundPackager/src/bin/Debug/net48/SoundPackager.exe" "$@"

@@ -8,9 +8,9 @@ root="$(pwd)"
 profile="$(mktemp -d)"
 status=0
 for tests in \
-  001_WBOCXLib/tests/bin/Debug/net48/WBOCXLib.Tests.dll \
-  003_JalmetroBuilder/tests/bin/Debug/net48/JalmetroBuilder.Tests.dll \
-  002_SoundPackager/tests/bin/Debug/net48/SoundPackager.Tests.dll
+  WBOCXLib/tests/bin/Debug/net48/WBOCXLib.Tests.dll \
+  JalmetroBuilder/tests/bin/Debug/net48/JalmetroBuilder.Tests.dll \
+  SoundPackager/tests/bin/Debug/net48/SoundPackager.Tests.dll
 do
   HOME="$profile" ALLUSERSPROFILE="$profile/AllUsers" SOUNDPACKAGER_OPENED="$profile/opened.txt" \
   ALSA_CONFIG_PATH="$root/stubs/asound.conf" PATH="$root/stubs/bin:$PATH" MONO_IOMAP=all \
