@@ -775,7 +775,7 @@ Public Class TaskDialog
         End Select
     End Sub
     Private Sub SetFooterContent()
-        Dim test As String = _DialogFooter
+        Dim footerText As String = _DialogFooter
         Dim r As Regex
         ' Only anchors of exactly this form become links. Any other tag stays in the displayed
         ' text and is stripped only when the footer is measured.
@@ -783,20 +783,20 @@ Public Class TaskDialog
         _Footer.Links.Clear()
 
         Dim m As Match
-        m = r.Match(test)
+        m = r.Match(footerText)
         While m.Success
             ' The next search starts from the start of the already-rewritten string, so
             ' m.Index is a position in the displayed text. For example, "See <a
             ' href=""x"">docs</a>" becomes "See docs" with a link at 4, length 4.
-            test = test.Replace(m.ToString, m.Result("$2"))
+            footerText = footerText.Replace(m.ToString, m.Result("$2"))
             Dim link As LinkLabel.Link = New LinkLabel.Link(m.Index, m.Result("$2").Length)
             link.Description = m.Result("$1")
             link.LinkData = m.Result("$1")
             link.Tag = m.Result("$1")
             _Footer.Links.Add(link)
-            m = r.Match(test)
+            m = r.Match(footerText)
         End While
-        _Footer.Text = test
+        _Footer.Text = footerText
         'Let the link be clickable
         AddHandler _Footer.LinkClicked, AddressOf Footer_LinkClicked
     End Sub

@@ -42,7 +42,7 @@ Public Class PackageManager
 
         If (PackageFile Is Nothing OrElse Not PackageFile.Exists) Then Return Nothing
         Dim sysSound As SystemSound, sysSoundGroup As SystemSoundGroup
-        Dim package As SoundPackage = New SoundPackage(), groupNode As XmlNodeList
+        Dim package As SoundPackage = New SoundPackage(), soundNodes As XmlNodeList
         Dim groupNodes As List(Of XmlNode), iconPath As String, regKey As Microsoft.Win32.RegistryKey
         Dim xmlDoc As XmlManager, hash As String, tempHash As PackageHash, packageDir As String
         Dim hashMatch As Boolean
@@ -156,10 +156,10 @@ Public Class PackageManager
                 End If
                 systemKeyName = packageRegPath & "\" & systemGroupName
                 sysSoundGroup = New SystemSoundGroup(systemKeyName, systemGroupName, systemGroupName, package.SystemName)
-                groupNode = .SelectNodes("sound")
-                If (groupNode IsNot Nothing AndAlso groupNode.Count <> 0) Then
-                    For v = 0 To groupNode.Count - 1
-                        With groupNode(v)
+                soundNodes = .SelectNodes("sound")
+                If (soundNodes IsNot Nothing AndAlso soundNodes.Count <> 0) Then
+                    For v = 0 To soundNodes.Count - 1
+                        With soundNodes(v)
                             'get the specific sound
                             soundName = String.Empty
                             If (.Attributes IsNot Nothing AndAlso .Attributes.Count > 0 AndAlso .Attributes("name") IsNot Nothing) Then
@@ -355,7 +355,7 @@ Public Class PackageManager
         'the condition that we already have generated an xml data file for the package
         Dim currFile As FileInfo, xmlPath As String
         Dim xml As XmlManager, packagePath As String = PackageManager.GetPackagePath(Package)
-        Dim list As XmlNode, systemSoundNameNodes() As String, soundNodes() As String
+        Dim groupNode As XmlNode, groupNameParts() As String, soundNameParts() As String
         Dim xPath As String, xmlText As String
         'grab the current SoundPackage's SoundPackage/xml data file
         xmlText = PackageManager.LoadXmlFromDataFile(packagePath)
@@ -369,11 +369,11 @@ Public Class PackageManager
 
                 xPath = .SystemName
                 If (xPath.Contains("'")) Then
-                    systemSoundNameNodes = xPath.Split("'"c)
+                    groupNameParts = xPath.Split("'"c)
                     xPath = "'"
-                    For y As Integer = 0 To systemSoundNameNodes.Length - 1
-                        xPath &= systemSoundNameNodes(y) & "'"
-                        If (y <> systemSoundNameNodes.Length - 1) Then
+                    For y As Integer = 0 To groupNameParts.Length - 1
+                        xPath &= groupNameParts(y) & "'"
+                        If (y <> groupNameParts.Length - 1) Then
                             xPath &= ", ""'"", '"
                         End If
                     Next
@@ -383,11 +383,11 @@ Public Class PackageManager
                 End If
                 'now we have to see if there's a group in this particular
                 'soundpackage
-                list = xml.SelectNode(xPath)
-                If (list Is Nothing) Then
+                groupNode = xml.SelectNode(xPath)
+                If (groupNode Is Nothing) Then
                     'doesnt exist lets create it then
-                    list = xml.CreateReturnNode("group", "SoundPackage/groups", "")
-                    xml.CreateAttributeOnNode("name", list, .SystemName)
+                    groupNode = xml.CreateReturnNode("group", "SoundPackage/groups", "")
+                    xml.CreateAttributeOnNode("name", groupNode, .SystemName)
                 End If
             End With
             'we now have the group or we've created it
@@ -400,11 +400,11 @@ Public Class PackageManager
                 With Package.SoundGroups(s).Sounds(sn)
                     xPath = .Name
                     If (xPath.Contains("'")) Then
-                        soundNodes = xPath.Split("'"c)
+                        soundNameParts = xPath.Split("'"c)
                         xPath = "'"
-                        For y As Integer = 0 To soundNodes.Length - 1
-                            xPath &= soundNodes(y) & "'"
-                            If (y <> soundNodes.Length - 1) Then
+                        For y As Integer = 0 To soundNameParts.Length - 1
+                            xPath &= soundNameParts(y) & "'"
+                            If (y <> soundNameParts.Length - 1) Then
                                 xPath &= ", ""'"", '"
                             End If
                         Next
@@ -421,7 +421,7 @@ Public Class PackageManager
                         att.Value = .Name
                         xn.Attributes.Append(att)
                         xn.InnerText = .SchemeSound
-                        list.AppendChild(xn)
+                        groupNode.AppendChild(xn)
                         sndNode = xn
                     End If
                     'no matter what, set new value
@@ -456,7 +456,7 @@ Public Class PackageManager
 
         Dim currFile As FileInfo, xmlPath As String
         Dim xml As XmlManager, packagePath As String = PackageManager.GetPackagePath(Package)
-        Dim list As XmlNode, systemSoundNameNodes() As String, soundNodes() As String
+        Dim groupNode As XmlNode, groupNameParts() As String, soundNameParts() As String
         Dim xPath As String, xmlText As String
         'grab the current SoundPackage's SoundPackage/xml data file
         xmlText = PackageManager.LoadXmlFromDataFile(packagePath)
@@ -486,11 +486,11 @@ Public Class PackageManager
 
                 xPath = .SystemName
                 If (xPath.Contains("'")) Then
-                    systemSoundNameNodes = xPath.Split("'"c)
+                    groupNameParts = xPath.Split("'"c)
                     xPath = "'"
-                    For y As Integer = 0 To systemSoundNameNodes.Length - 1
-                        xPath &= systemSoundNameNodes(y) & "'"
-                        If (y <> systemSoundNameNodes.Length - 1) Then
+                    For y As Integer = 0 To groupNameParts.Length - 1
+                        xPath &= groupNameParts(y) & "'"
+                        If (y <> groupNameParts.Length - 1) Then
                             xPath &= ", ""'"", '"
                         End If
                     Next
@@ -500,11 +500,11 @@ Public Class PackageManager
                 End If
                 'now we have to see if there's a group in this particular
                 'soundpackage
-                list = xml.SelectNode(xPath)
-                If (list Is Nothing) Then
+                groupNode = xml.SelectNode(xPath)
+                If (groupNode Is Nothing) Then
                     'doesnt exist lets create it then
-                    list = xml.CreateReturnNode("group", "SoundPackage/groups", "")
-                    xml.CreateAttributeOnNode("name", list, .SystemName)
+                    groupNode = xml.CreateReturnNode("group", "SoundPackage/groups", "")
+                    xml.CreateAttributeOnNode("name", groupNode, .SystemName)
                 End If
             End With
             'we now have the group or we've created it
@@ -517,11 +517,11 @@ Public Class PackageManager
                 With Package.SoundGroups(s).Sounds(sn)
                     xPath = .Name
                     If (xPath.Contains("'")) Then
-                        soundNodes = xPath.Split("'"c)
+                        soundNameParts = xPath.Split("'"c)
                         xPath = "'"
-                        For y As Integer = 0 To soundNodes.Length - 1
-                            xPath &= soundNodes(y) & "'"
-                            If (y <> soundNodes.Length - 1) Then
+                        For y As Integer = 0 To soundNameParts.Length - 1
+                            xPath &= soundNameParts(y) & "'"
+                            If (y <> soundNameParts.Length - 1) Then
                                 xPath &= ", ""'"", '"
                             End If
                         Next
@@ -538,7 +538,7 @@ Public Class PackageManager
                         att.Value = .Name
                         xn.Attributes.Append(att)
                         xn.InnerText = .SchemeSound
-                        list.AppendChild(xn)
+                        groupNode.AppendChild(xn)
                         sndNode = xn
                     End If
                     'no matter what, set new value

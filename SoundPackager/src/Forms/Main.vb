@@ -433,7 +433,7 @@ Public Class Main
         e.Graphics.DrawString(CurrentPackage.Author, _ListSmallFont, ItemBrush, AuthorPosition)
 
         Dim IconSize As Integer = 16
-        Dim IconPadding2 As Integer = 4
+        Dim IconSpacing As Integer = 4
 
         ' The edit icon is right-aligned 8 pixels from the item edge, and the apply icon sits 4
         ' pixels to its left. The hit tests in ItemMouseUp and ItemMouseMove use the same offsets.
@@ -459,19 +459,19 @@ Public Class Main
             ' and is only updated when its icon is drawn.
             ListPackagesItem.NoteIconRect = New Rectangle(NotesIconPosition.X, NotesIconPosition.Y, IconSize, IconSize)
             e.Graphics.DrawImage(_ListNotesIcon, NotesIconPosition.X, NotesIconPosition.Y, IconSize, IconSize)
-            XPos += IconSize + IconPadding2
+            XPos += IconSize + IconSpacing
         End If
         If Not String.IsNullOrEmpty(CurrentPackage.Email) Then
             Dim EmailIconPosition As Point = New Point(XPos, e.Bounds.Y + 4)
             ListPackagesItem.EmailIconRect = New Rectangle(EmailIconPosition.X, EmailIconPosition.Y, IconSize, IconSize)
             e.Graphics.DrawImage(_ListEmailIcon, EmailIconPosition.X, EmailIconPosition.Y, IconSize, IconSize)
-            XPos += IconSize + IconPadding2
+            XPos += IconSize + IconSpacing
         End If
         If Not String.IsNullOrEmpty(CurrentPackage.Website) Then
             Dim WebsiteIconPosition As Point = New Point(XPos, e.Bounds.Y + 4)
             ListPackagesItem.WebsiteIconRect = New Rectangle(WebsiteIconPosition.X, WebsiteIconPosition.Y, IconSize, IconSize)
             e.Graphics.DrawImage(_ListWebsiteIcon, WebsiteIconPosition.X, WebsiteIconPosition.Y, IconSize, IconSize)
-            XPos += IconSize + IconPadding2
+            XPos += IconSize + IconSpacing
         End If
         If Not String.IsNullOrEmpty(CurrentPackage.PreviewSound) Then
             Dim PreviewIconPosition As Point = New Point(XPos, e.Bounds.Y + 3)

@@ -27,10 +27,10 @@ Public Class Password
 
     End Sub
 
-    Private Sub NewPackage_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
+    Private Sub Password_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
     End Sub
 
-    Private Sub NewPackage_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles Me.Paint
+    Private Sub Password_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles Me.Paint
         Dim p1 As Point = New Point(12, _ButtonCancel.Top - 6)
         Dim p2 As Point = New Point(Me.ClientSize.Width - 12, _ButtonCancel.Top - 6)
 
