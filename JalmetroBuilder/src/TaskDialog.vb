@@ -591,9 +591,7 @@ Public Class TaskDialog
     Public Shared Function RemoveHtml(ByVal Text As String) As String
         If Text = String.Empty Then Return String.Empty
         Dim regex As New Regex("<[^>]*>", RegexOptions.Singleline Or RegexOptions.IgnoreCase)
-        Dim NoHtml As String
-        NoHtml = regex.Replace(Text, "")
-        Return NoHtml
+        Return regex.Replace(Text, "")
     End Function
 
     ''' <summary>
@@ -694,28 +692,23 @@ Public Class TaskDialog
 
             Case TaskIcon.Shield
                 Dim hIcon As Integer = ExtractIcon(0, "XPSP2RES.DLL", IDI_SHIELD)
-                Dim hnParam As IntPtr = New IntPtr(hIcon)
-                _Icon = System.Drawing.Icon.FromHandle(hnParam)
+                _Icon = System.Drawing.Icon.FromHandle(New IntPtr(hIcon))
 
             Case TaskIcon.ShieldCheck
                 Dim hIcon As Integer = ExtractIcon(0, "XPSP2RES.DLL", IDI_SHIELDCHECK)
-                Dim hnParam As IntPtr = New IntPtr(hIcon)
-                _Icon = System.Drawing.Icon.FromHandle(hnParam)
+                _Icon = System.Drawing.Icon.FromHandle(New IntPtr(hIcon))
 
             Case TaskIcon.ShieldCritical
                 Dim hIcon As Integer = ExtractIcon(0, "XPSP2RES.DLL", IDI_SHIELDCRITICAL)
-                Dim hnParam As IntPtr = New IntPtr(hIcon)
-                _Icon = System.Drawing.Icon.FromHandle(hnParam)
+                _Icon = System.Drawing.Icon.FromHandle(New IntPtr(hIcon))
 
             Case TaskIcon.ShieldQuestion
                 Dim hIcon As Integer = ExtractIcon(0, "XPSP2RES.DLL", IDI_SHIELDQUESTION)
-                Dim hnParam As IntPtr = New IntPtr(hIcon)
-                _Icon = System.Drawing.Icon.FromHandle(hnParam)
+                _Icon = System.Drawing.Icon.FromHandle(New IntPtr(hIcon))
 
             Case TaskIcon.ShieldWarning
                 Dim hIcon As Integer = ExtractIcon(0, "XPSP2RES.DLL", IDI_SHIELDWARNING)
-                Dim hnParam As IntPtr = New IntPtr(hIcon)
-                _Icon = System.Drawing.Icon.FromHandle(hnParam)
+                _Icon = System.Drawing.Icon.FromHandle(New IntPtr(hIcon))
 
                 ' Custom icon is handled separately
         End Select
@@ -744,32 +737,27 @@ Public Class TaskDialog
                 ' Requests a single icon. Only the small handle is used, for the 16px footer
                 ' icon.
                 ExtractIconEx("XPSP2RES.DLL", IDI_SHIELD, hIconLarge, hIconSmall, 1)
-                Dim hnParam As IntPtr = New IntPtr(hIconSmall)
-                _FooterIcon = System.Drawing.Icon.FromHandle(hnParam)
+                _FooterIcon = System.Drawing.Icon.FromHandle(New IntPtr(hIconSmall))
 
             Case TaskIcon.ShieldCheck
                 Dim hIconLarge As Integer, hIconSmall As Integer
                 ExtractIconEx("XPSP2RES.DLL", IDI_SHIELDCHECK, hIconLarge, hIconSmall, 1)
-                Dim hnParam As IntPtr = New IntPtr(hIconSmall)
-                _FooterIcon = System.Drawing.Icon.FromHandle(hnParam)
+                _FooterIcon = System.Drawing.Icon.FromHandle(New IntPtr(hIconSmall))
 
             Case TaskIcon.ShieldCritical
                 Dim hIconLarge As Integer, hIconSmall As Integer
                 ExtractIconEx("XPSP2RES.DLL", IDI_SHIELDCRITICAL, hIconLarge, hIconSmall, 1)
-                Dim hnParam As IntPtr = New IntPtr(hIconSmall)
-                _FooterIcon = System.Drawing.Icon.FromHandle(hnParam)
+                _FooterIcon = System.Drawing.Icon.FromHandle(New IntPtr(hIconSmall))
 
             Case TaskIcon.ShieldQuestion
                 Dim hIconLarge As Integer, hIconSmall As Integer
                 ExtractIconEx("XPSP2RES.DLL", IDI_SHIELDQUESTION, hIconLarge, hIconSmall, 1)
-                Dim hnParam As IntPtr = New IntPtr(hIconSmall)
-                _FooterIcon = System.Drawing.Icon.FromHandle(hnParam)
+                _FooterIcon = System.Drawing.Icon.FromHandle(New IntPtr(hIconSmall))
 
             Case TaskIcon.ShieldWarning
                 Dim hIconLarge As Integer, hIconSmall As Integer
                 ExtractIconEx("XPSP2RES.DLL", IDI_SHIELDWARNING, hIconLarge, hIconSmall, 1)
-                Dim hnParam As IntPtr = New IntPtr(hIconSmall)
-                _FooterIcon = System.Drawing.Icon.FromHandle(hnParam)
+                _FooterIcon = System.Drawing.Icon.FromHandle(New IntPtr(hIconSmall))
 
                 ' Custom icon is not supported in the footer
         End Select

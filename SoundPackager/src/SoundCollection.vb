@@ -296,7 +296,7 @@ Public Class SoundPackage
     ''' bitmap. Assigning PreviewIcon on either copy disposes the bitmap the other still holds.
     ''' </summary>
     Public Function Clone() As Object Implements System.ICloneable.Clone
-        Return CType(Me.MemberwiseClone(), SoundPackage)
+        Return Me.MemberwiseClone()
     End Function
 
     Public Property AllowCopy() As Boolean

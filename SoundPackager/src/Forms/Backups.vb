@@ -112,7 +112,7 @@ Public Class Backups
         If Result.Equals(ContinueText) = False Then Return
 
         ' MultiSelect is off, so the first selected item is the only one.
-        Dim Backup As BackupListItem = CType(CObj(_ListBackups.SelectedItems(0)), BackupListItem)
+        Dim Backup As BackupListItem = CType(_ListBackups.SelectedItems(0), BackupListItem)
         Try
             'Delete backup
             If Backup.Original = False Then Backup.File.Delete()
@@ -169,7 +169,7 @@ Public Class Backups
             _SelectedBackup = Nothing
             Return
         End If
-        Dim Backup As BackupListItem = CType(CObj(_ListBackups.SelectedItems(0)), BackupListItem)
+        Dim Backup As BackupListItem = CType(_ListBackups.SelectedItems(0), BackupListItem)
         ' The original backup can't be removed, so its Remove button is disabled.
         _ButtonRemove.Enabled = (Backup.Original = False)
         _SelectedBackup = Backup.File
