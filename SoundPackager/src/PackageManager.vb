@@ -128,7 +128,7 @@ Public Class PackageManager
 
             iconPath = packageDir & "\" & iconPath
             If (PackageManager.IsInsideFolder(packageDir, iconPath) AndAlso File.Exists(iconPath)) Then
-                package.PreviewIcon = Jalmetro.Drawing.Graphics.CreateThumbnail(iconPath, 48, 48)
+                package.PreviewIcon = Jalmetro.Drawing.Graphics.CreateThumbnail(iconPath, SoundPackage.PreviewIconWidth, SoundPackage.PreviewIconHeight)
             End If
 
         End If

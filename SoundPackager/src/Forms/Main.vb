@@ -404,14 +404,14 @@ Public Class Main
         Dim TitleText As String = CurrentPackage.Name
         ' The title starts 6 pixels after the 48-pixel icon. The icon is always scaled to 48x48
         ' whatever the bitmap's own size.
-        Dim TitlePosition As Point = New Point(IconPadding.X + 6 + 48, IconPadding.Y)
+        Dim TitlePosition As Point = New Point(IconPadding.X + 6 + SoundPackage.PreviewIconWidth, IconPadding.Y)
         Dim TitleSize As SizeF = e.Graphics.MeasureString(TitleText, _ListTitleFont, e.Bounds.Width)
         e.DrawBackground()
         ' The caller's interpolation mode is saved and restored after the icons, so only the icon
         ' scaling uses bicubic.
         Dim InterpolationMode As Drawing2D.InterpolationMode = e.Graphics.InterpolationMode
         e.Graphics.InterpolationMode = Drawing2D.InterpolationMode.HighQualityBicubic
-        e.Graphics.DrawImage(IconImage, IconPadding.X, IconPadding.Y, 48, 48)
+        e.Graphics.DrawImage(IconImage, IconPadding.X, IconPadding.Y, SoundPackage.PreviewIconWidth, SoundPackage.PreviewIconHeight)
         If CurrentPackage.SystemPackage = True Then
             e.Graphics.DrawImage(_SystemSchemeIcon, IconPadding.X + IconImage.Width - _SystemSchemeIcon.Width, IconPadding.Y + IconImage.Height - _SystemSchemeIcon.Height, _SystemSchemeIcon.Width, _SystemSchemeIcon.Height)
         End If
