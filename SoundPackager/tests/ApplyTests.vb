@@ -13,7 +13,7 @@ Public Class ApplyTests
         Return CStr(Registry.GetValue("HKEY_CURRENT_USER\AppEvents\Schemes\Apps\" & EventKey & "\Chimes", "", Nothing))
     End Function
 
-    ' Job 5: Enhanced copies the sounds to the live folder, writes the scheme and makes it current.
+    ' Enhanced copies the sounds to the live folder, writes the scheme and makes it current.
     <Fact>
     Public Sub EnhancedCopiesTheSoundsAndMakesTheSchemeCurrent()
         CreateChimes()
@@ -60,7 +60,7 @@ Public Class ApplyTests
         Assert.Equal(Config.PackageLiveDataPath & "Chimes\Minimize.wav", Current(".Default\WindowsLogon"))
     End Sub
 
-    ' Job 6: applying Windows Default offers the Windows defaults, all sounds off, or nothing.
+    ' Applying Windows Default offers the Windows defaults, all sounds off, or nothing.
     <Fact>
     Public Sub WindowsDefaultRestoresTheDefaultsOrTurnsAllSoundsOff()
         CreateChimes()

@@ -15,7 +15,7 @@ Public Class BackupTests
         Return Config.CurrentSelectedPackage
     End Function
 
-    ' Job 10: Restore lists the backups, the original first; reverting to one reloads the package
+    ' Restore lists the backups, the original first; reverting to one reloads the package
     ' and opens the editor on it.
     <Fact>
     Public Sub RestoreListsTheOriginalFirstAndRevertsToIt()

@@ -22,7 +22,7 @@ Public Class EditTests
         Editor._ButtonSoundDefault.PerformClick()
     End Sub
 
-    ' Job 4: what the editor is given is saved in the package file; after a restart the password
+    ' What the editor is given is saved in the package file; after a restart the password
     ' guards it, the editor shows the same values, and applying after editing writes its sounds.
     <Fact>
     Public Sub TheEditorSavesThePackageAndApplyFollows()

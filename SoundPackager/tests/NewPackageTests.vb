@@ -1,7 +1,7 @@
 Public Class NewPackageTests
     Inherits ProgramTest
 
-    ' Job 3: Add creates the package and opens the editor; Cancel there takes it away again.
+    ' Add creates the package and opens the editor; Cancel there takes it away again.
     <Fact>
     Public Sub AddOpensTheEditorAndCancelTakesThePackageAway()
         OpenMain()

@@ -11,7 +11,7 @@ Public Class PackageFileTests
         Return Outside
     End Function
 
-    ' Job 7: Open imports a package into the packages folder and the list.
+    ' Open imports a package into the packages folder and the list.
     <Fact>
     Public Sub OpenImportsAPackage()
         OpenMain()
@@ -49,7 +49,7 @@ Public Class PackageFileTests
         Assert.True(File.Exists(Outside))
     End Sub
 
-    ' Job 8: Copy adds "Copy of" the package, and a package whose author allows no copies keeps
+    ' Copy adds "Copy of" the package, and a package whose author allows no copies keeps
     ' its Copy button disabled, after a restart too.
     <Fact>
     Public Sub CopyAddsACopyUnlessTheAuthorForbidsIt()
@@ -67,7 +67,7 @@ Public Class PackageFileTests
         Assert.False(Config.CurrentSelectedPackage.AllowCopy)
     End Sub
 
-    ' Job 9: Remove takes the package from the list only (its file moves to Removed), with its
+    ' Remove takes the package from the list only (its file moves to Removed), with its
     ' file, or not at all.
     <Theory>
     <InlineData("Remove from List", "Removed/Bells.soundpack")>

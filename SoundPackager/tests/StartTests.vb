@@ -1,7 +1,7 @@
 Public Class StartTests
     Inherits ProgramTest
 
-    ' Job 1: the list shows Windows Default and the packages folder's packages, the All Users
+    ' The list shows Windows Default and the packages folder's packages, the All Users
     ' packages are copied in once, and a package named on the command line is selected.
     <Fact>
     Public Sub TheListShowsEveryPackageAndSelectsTheOneOnTheCommandLine()

@@ -1,7 +1,7 @@
 Public Class TrialTests
     Inherits ProgramTest
 
-    ' Job 2: without an activation the Nag opens at start; Activate runs the helper, whose refusal
+    ' Without an activation the Nag opens at start; Activate runs the helper, whose refusal
     ' is reported, Purchase opens the product page, and Continue closes the Nag.
     <Fact>
     Public Sub TheNagReportsTheRefusedActivationAndOpensThePurchasePage()

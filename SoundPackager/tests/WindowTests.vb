@@ -1,7 +1,7 @@
 Public Class WindowTests
     Inherits ProgramTest
 
-    ' Job 11: the item's small icons show the notes as a tooltip, open the e-mail and the website,
+    ' The item's small icons show the notes as a tooltip, open the e-mail and the website,
     ' and play the preview sound (a missing one is reported, and not played).
     <Fact>
     Public Sub TheSmallIconsShowNotesOpenMailAndWebsiteAndPlayThePreview()
@@ -35,7 +35,7 @@ Public Class WindowTests
         Assert.False(ReportedAgain)
     End Sub
 
-    ' Job 12: Advanced saves its options; a new packages folder reloads the list from it, and a
+    ' Advanced saves its options; a new packages folder reloads the list from it, and a
     ' folder that does not exist is refused.
     <Fact>
     Public Sub AdvancedSavesItsOptionsAndReloadsTheListFromANewFolder()
@@ -64,7 +64,7 @@ Public Class WindowTests
         Assert.False(Config.ApplyOnEdit)
     End Sub
 
-    ' Job 13: About shows the version. Job 14: Get More opens the gallery page.
+    ' About shows the version, and Get More opens the gallery page.
     <Fact>
     Public Sub AboutShowsTheVersionAndGetMoreOpensTheGallery()
         OpenMain()
@@ -77,7 +77,7 @@ Public Class WindowTests
         WaitForOpened(Sound_Packager.My.Resources.SoundPackagerGalleryUrl)
     End Sub
 
-    ' Job 15: a second launch hands its .soundpack to the running window, which selects it.
+    ' A second launch hands its .soundpack to the running window, which selects it.
     <Fact>
     Public Sub ASecondLaunchsPackageIsSelectedInTheRunningWindow()
         OpenMain()
@@ -90,7 +90,7 @@ Public Class WindowTests
         Assert.Equal("Bells", Config.CurrentSelectedPackage.Name)
     End Sub
 
-    ' Job 16: an unhandled error is written to the debug file and shown in a dialog.
+    ' An unhandled error is written to the debug file and shown in a dialog.
     <Fact>
     Public Sub AnUnhandledErrorIsWrittenToTheDebugFileAndShown()
         OpenMain()
