@@ -1025,17 +1025,17 @@ Public Class Main
         RestoreDlg.MinimizeButton = False
         RestoreDlg.SetCustomIcon(My.Resources.soundgroup)
 
-        Dim RestoreDefaultsDresult As String = RestoreDlg.Show
+        Dim RestoreDefaultsResult As String = RestoreDlg.Show
         ' Both choices first disable all sounds and clear the applied package. "Use Windows
         ' defaults" then also restores the default scheme. Any other result does nothing.
-        If RestoreDefaultsDresult.Equals(WinDefault) Then
+        If RestoreDefaultsResult.Equals(WinDefault) Then
             Me.Cursor = Cursors.WaitCursor
             PackageManager.DisableAllSounds()
             PackageManager.SetWindowsDefault()
             Config.CurrentAppliedPackage = Nothing
             Me.Cursor = Cursors.Arrow
 
-        ElseIf RestoreDefaultsDresult.Equals(DontWinDefault) Then
+        ElseIf RestoreDefaultsResult.Equals(DontWinDefault) Then
             Me.Cursor = Cursors.WaitCursor
             PackageManager.DisableAllSounds()
             Config.CurrentAppliedPackage = Nothing
